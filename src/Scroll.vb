@@ -13,6 +13,25 @@ Public Class Scroll
     Public x1, y1 As Integer
     Public RectImagen As Rectangle
 
+    ''' <summary>
+    ''' Sets the panels, alternating Textura1 and Textura2 side by side from x 0, and the speed
+    ''' that Update moves them by. Imagen is Textura1, for a scroll that carries one image at x1, y1.
+    ''' </summary>
+    Public Sub Load(Textura1 As Texture2D, Textura2 As Texture2D, Velocidad As Integer)
+        Speed = Velocidad
+        Width = Textura1.Width
+        Height = Textura1.Height
+        Imagen = Textura1
+        For i As Int16 = 0 To 11
+            If i Mod 2 = 0 Then
+                Fondos(i) = Textura1
+            Else
+                Fondos(i) = Textura2
+            End If
+            MoverX(i) = New Vector2(i * Width, 0)
+        Next
+    End Sub
+
     Public Sub Update(gameTime As GameTime, Direccion As Int16)
         ' Move all the Fondos[i] to the left or to the right, depending on the direction
         For i As Int16 = 0 To 11

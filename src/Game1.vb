@@ -143,6 +143,17 @@ Public Class Game1
     ''' Bound 11 gives 12 slots, 0 to 11.
     ''' </summary>
     Dim Sonido() As SoundEffect = New SoundEffect(11) {}       'Array de efectos de sonido (se puede añadir más sonidos fácilmente - Max 12)
+
+    Const Suelo As Integer = 570              'Línea del suelo: pies de Kirby y de los enemigos caminantes
+    Const VelScroll As Integer = 4            'Pasos del scroll (y velocidad normal de Kirby)
+    ReadOnly EnemigosNivel() As Integer = {36, 42, 43, 91}      'NumE niveles 1 a 4
+    ReadOnly PlatafNivel() As Integer = {27, 30, 33, 36}        'NumP niveles 1 a 4
+    ReadOnly ColoresT() As Color = {Color.Red, Color.Yellow, Color.Green, Color.PeachPuff, Color.Orange, Color.SkyBlue, Color.Violet}      'Color por transformación (NumeroT)
+    ''' <summary>
+    ''' The channel's page that btnCanal opens; its own address is not in the files, so this is the
+    ''' site's home page.
+    ''' </summary>
+    Const PaginaCanal As String = "https://www.youtube.com/"
     Public Sub New()
         graphics = New GraphicsDeviceManager(Me)
 
@@ -241,6 +252,468 @@ Public Class Game1
         ' Base Initialize calls LoadContent, so every field LoadContent may read has to be set
         ' above this line.
         MyBase.Initialize()
+    End Sub
+
+    Protected Overrides Sub LoadContent()
+        spriteBatch = New SpriteBatch(GraphicsDevice)
+        Fuente1 = Content.Load(Of SpriteFont)("Fuente1")
+        Fuente2 = Content.Load(Of SpriteFont)("Fuente2")
+        FondoP = Content.Load(Of Texture2D)("Imagenes\FondoP")
+        FondoT = Content.Load(Of Texture2D)("Imagenes\FondoT")
+        FondoA = Content.Load(Of Texture2D)("Imagenes\FondoA")
+        Fondo1 = Content.Load(Of Texture2D)("Imagenes\Fondo1")
+        Fondo2 = Content.Load(Of Texture2D)("Imagenes\Fondo2")
+        Textura1 = Content.Load(Of Texture2D)("Imagenes\Player1")
+        Textura2 = Content.Load(Of Texture2D)("Imagenes\WaddleDee")
+        Texto = Content.Load(Of Texture2D)("Imagenes\Texto")
+        Estrella = Content.Load(Of Texture2D)("Imagenes\Estrella")
+        LogoEs = Content.Load(Of Texture2D)("Imagenes\LogoEs")
+        ItemVolar = Content.Load(Of Texture2D)("Imagenes\ItemVolar")
+        LogoIv = Content.Load(Of Texture2D)("Imagenes\LogoIv")
+        Puerta = Content.Load(Of Texture2D)("Imagenes\Puerta")
+        TexturaPlataf = Content.Load(Of Texture2D)("Imagenes\Plataforma")
+        TexturaLogoV = Content.Load(Of Texture2D)("Imagenes\LogoV")
+        TexturaSaludR = Content.Load(Of Texture2D)("Imagenes\SaludR")
+        TexturaSaludA = Content.Load(Of Texture2D)("Imagenes\SaludA")
+        TexturaLogoEF = Content.Load(Of Texture2D)("Imagenes\LogoEF")
+        TexturaSaludRF = Content.Load(Of Texture2D)("Imagenes\SaludRF")
+        TexturaSaludAF = Content.Load(Of Texture2D)("Imagenes\SaludAF")
+        btnMenu = New cBoton(Content.Load(Of Texture2D)("Imagenes\btnMenu"), New Vector2(150, 450))
+        btnCanal = New cBoton(Content.Load(Of Texture2D)("Imagenes\btnCanal"), New Vector2(450, 450))
+        Cancion = Content.Load(Of Song)("Sonidos\Cancion")
+        ' 0 menú, 1 elegir, 2 salto, 3 golpe, 4 game over, 5 item, 6 puerta
+        Dim efectos() As String = {"Menu", "Elegir", "Salto", "Golpe", "GameOver", "Item", "Puerta"}
+        For s As Integer = 0 To efectos.Length - 1
+            Sonido(s) = Content.Load(Of SoundEffect)("Sonidos\" + efectos(s))
+        Next
+        VerT = True
+        VerA = False
+        If Mus = "ON" Then
+            PlaySongs.PlayMusic(Cancion)
+        End If
+
+        'NIVEL: fondo, Kirby, plataformas, items, puerta y enemigos
+        Desplaza.Load(Fondo1, Fondo2, VelScroll)
+        Pos1 = New Vector2(100, Suelo - 40)
+        Speed = New Vector2(VelScroll, 0)
+        Player1.Load(Textura1, Pos1, 40, 40, 4, 120, False, 1.0, True, False, 0, 0, 0)
+        WaddleDee.Load(Content.Load(Of Texture2D)("Imagenes\WaddleDeeR"), Pos1, 55, 50, 7, 120, False, 1.0, True, False, 0, 0, 0)
+        rectSalud = New Rectangle(80, 12, Salud * 2, TexturaSaludA.Height)
+        rectSaludF = New Rectangle(580, 52, SaludF, TexturaSaludAF.Height)
+        texturaEstrella = Colores(Estrella)
+        texturaItemVolar = Colores(ItemVolar)
+
+        For n As Integer = 0 To NumP - 1
+            Plataforma(n).Load(TexturaPlataf, TexturaPlataf, VelScroll)
+            Plataforma(n).x1 = 300 + n * (9000 \ NumP)
+            Plataforma(n).y1 = 440 - (n Mod 2) * 60
+        Next
+
+        For i As Short = 0 To NumS - 1
+            ItemE(i).Tipo = CShort(i Mod 4 + 1)
+            ItemE(i).Text = Content.Load(Of Texture2D)("Imagenes\Item" + CStr(ItemE(i).Tipo))
+            ItemE(i).texturaC = Colores(ItemE(i).Text)
+            ItemE(i).scroll.Load(ItemE(i).Text, ItemE(i).Text, VelScroll)
+            ItemE(i).scroll.x1 = 500 + i * 1000
+            ItemE(i).scroll.y1 = Suelo - 30 - (i Mod 3) * 50
+        Next
+
+        ItemScroll.Load(ItemVolar, ItemVolar, VelScroll)
+        For f As Short = 0 To NumF - 1
+            ItemF(f).Text = ItemVolar
+            ItemF(f).texturaC = texturaItemVolar
+            ItemF(f).scroll.Load(ItemVolar, ItemVolar, VelScroll)
+        Next
+        PonerItemsVolar()
+
+        PuertaScroll.Load(Puerta, Puerta, VelScroll)
+        PuertaScroll.x1 = 12 * AnchoF - 200
+        PuertaScroll.y1 = Suelo - Puerta.Height
+
+        ' Every enemy starts moving along the stage; once MalotesEnemigos has loaded it, a walker
+        ' (Speed.Y 0) stands on the ground and a flyer in the air.
+        For n As Integer = 0 To NumE - 1
+            Enemigos(n).PosTextura = New Vector2(600 + n * (8200 \ NumE), 0)
+            Enemigos(n).Speed = New Vector2(If(n Mod 2 = 0, 1, -1), If(n Mod 3 = 0, -1, 1))
+        Next
+        MalotesEnemigos()
+        For n As Integer = 0 To NumE - 1
+            If Enemigos(n).Speed.Y = 0 Then
+                Enemigos(n).PosTextura.Y = Suelo - Enemigos(n).Rectangulo.Height
+            Else
+                Enemigos(n).PosTextura.Y = 250 + (n Mod 4) * 50
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Places the flying items for the level; with Item "OFF" ItemScroll stands above the screen and
+    ''' the ItemF are hidden, so none shows or can be taken.
+    ''' </summary>
+    Private Sub PonerItemsVolar()
+        ItemScroll.x1 = 1200
+        ItemScroll.y1 = If(Item = "ON", Suelo - 90, -ItemVolar.Height)
+        For f As Short = 0 To NumF - 1
+            ItemF(f).scroll.x1 = 3500 + f * 2500
+            ItemF(f).scroll.y1 = Suelo - 90
+            ItemF(f).Vis = (Item = "ON")
+        Next
+    End Sub
+
+    Private Shared Function Colores(ByVal t As Texture2D) As Color()
+        Dim datos(t.Width * t.Height - 1) As Color
+        t.GetData(datos)
+        Return datos
+    End Function
+
+    ''' <summary>
+    ''' Sets NIVEL with its NumE and NumP, then Initialize lays it out.
+    ''' </summary>
+    Private Sub CambiaNivel(ByVal n As Integer)
+        NIVEL = n
+        If n < 5 Then
+            NumE = EnemigosNivel(n - 1)
+            NumP = PlatafNivel(n - 1)
+        End If
+        Initialize()
+    End Sub
+
+    Private Sub Efecto(ByVal i As Integer)
+        If Sfx = "ON" Then
+            Sonido(i).Play()
+        End If
+    End Sub
+
+    Protected Overrides Sub Update(ByVal gameTime As GameTime)
+        Dim teclado As KeyboardState = Keyboard.GetState()
+        If NIVEL = 5 Then
+            PantallaFinal()
+        ElseIf GO = True Then
+            MenuTitulo(teclado)
+        ElseIf MK = True Then
+            If teclado.IsKeyDown(Keys.F1) Then
+                GO = True
+                CambiaNivel(1)
+            End If
+        Else
+            Juego(gameTime, teclado)
+        End If
+        MyBase.Update(gameTime)
+    End Sub
+
+    Private Sub MenuTitulo(ByVal teclado As KeyboardState)
+        ' One press of Enter counts once: delay stays up while it is held and counts down after.
+        Dim enter As Boolean = False
+        If teclado.IsKeyDown(Keys.Enter) Then
+            enter = (delay = 0)
+            delay = 15
+        ElseIf delay > 0 Then
+            delay -= 1
+        End If
+
+        If GOo = False Then
+            If teclado.IsKeyDown(Keys.Down) Then
+                If SWTeclaD = False And MenuP < 3 Then
+                    MenuP += 1
+                    Efecto(0)
+                End If
+                SWTeclaD = True
+            Else
+                SWTeclaD = False
+            End If
+            If teclado.IsKeyDown(Keys.Up) Then
+                If SWTeclaU = False And MenuP > 1 Then
+                    MenuP -= 1
+                    Efecto(0)
+                End If
+                SWTeclaU = True
+            Else
+                SWTeclaU = False
+            End If
+            If enter Then
+                Efecto(1)
+                Select Case MenuP
+                    Case 1
+                        GO = False
+                    Case 2
+                        GOo = True
+                        MenuO = 0
+                    Case 3
+                        Me.Exit()
+                End Select
+            End If
+        Else
+            If teclado.IsKeyDown(Keys.Down) Then
+                If SWTeclaD2 = False And MenuO < 5 Then
+                    MenuO += 1
+                    Efecto(0)
+                End If
+                SWTeclaD2 = True
+            Else
+                SWTeclaD2 = False
+            End If
+            If teclado.IsKeyDown(Keys.Up) Then
+                If SWTeclaU2 = False And MenuO > 1 Then
+                    MenuO -= 1
+                    Efecto(0)
+                End If
+                SWTeclaU2 = True
+            Else
+                SWTeclaU2 = False
+            End If
+            If enter Then
+                Select Case MenuO
+                    Case 1
+                        If Mus = "ON" Then
+                            Mus = "OFF"
+                            PlaySongs.StopMusic()
+                        Else
+                            Mus = "ON"
+                            PlaySongs.PlayMusic(Cancion)
+                        End If
+                    Case 2
+                        Sfx = If(Sfx = "ON", "OFF", "ON")
+                    Case 3
+                        Item = If(Item = "ON", "OFF", "ON")
+                        PonerItemsVolar()
+                    Case 4
+                        VerT = True
+                        VerA = False
+                    Case 5
+                        VerA = True
+                        VerT = False
+                End Select
+                Efecto(1)
+            End If
+            If teclado.IsKeyDown(Keys.Space) Then
+                GOo = False
+                VerA = False
+                VerT = True
+            End If
+        End If
+
+        If teclado.IsKeyDown(Keys.Escape) Then
+            Me.Exit()
+        End If
+    End Sub
+
+    Private Sub Juego(ByVal gameTime As GameTime, ByVal teclado As KeyboardState)
+        ' The door was reached on the last frame, which Draw showed without Kirby.
+        If CIp = True Then
+            CambiaNivel(NIVEL + 1)
+            Return
+        End If
+
+        Dim ancho As Integer = Player1.Rectangulo.Width
+        Dim alto As Integer = Player1.Rectangulo.Height
+        If teclado.IsKeyDown(Keys.Left) Then
+            Pos1.X = Math.Max(0, Pos1.X - Speed.X)
+        End If
+        If teclado.IsKeyDown(Keys.Right) Then
+            ' Past the middle of the screen the stage moves instead of Kirby, until its end.
+            If Pos1.X < AnchoF \ 2 Or STOP_f = True Then
+                Pos1.X = Math.Min(AnchoF - ancho, Pos1.X + Speed.X)
+            Else
+                For paso As Integer = 1 To CInt(Speed.X) \ VelScroll
+                    If STOP_f = False Then
+                        Desplazar(gameTime)
+                    End If
+                Next
+            End If
+        End If
+        If Speed.X > VelScroll Then              'Item velocidad
+            Ti2 -= 1
+            If Ti2 = 0 Then
+                Speed.X = VelScroll
+                Ti2 = 300
+            End If
+        End If
+
+        ' Salto: True while Kirby is in the air. With the flying item Up lifts him at any time.
+        If teclado.IsKeyDown(Keys.Up) Then
+            If CIv = True Then
+                Speed.Y = -4
+            ElseIf Salto = False Then
+                Speed.Y = -13
+                Efecto(2)
+            End If
+        End If
+        Speed.Y = Math.Min(Speed.Y + 0.5F, 8)
+        Pos1.Y = Math.Max(0, Pos1.Y + Speed.Y)
+        Salto = True
+        If Pos1.Y >= Suelo - alto Then
+            Pos1.Y = Suelo - alto
+            Speed.Y = 0
+            Salto = False
+        End If
+        For n As Integer = 0 To NumP - 1
+            Dim plat As New Rectangle(Plataforma(n).x1, Plataforma(n).y1, TexturaPlataf.Width, TexturaPlataf.Height)
+            SWCP(n) = Speed.Y >= 0 AndAlso ColisionPlataf(New Rectangle(CInt(Pos1.X), CInt(Pos1.Y), ancho, alto), plat)
+            If SWCP(n) = True Then
+                Pos1.Y = plat.Top - alto
+                Speed.Y = 0
+                Salto = False
+            End If
+        Next
+
+        Player1.PosTextura = Pos1
+        Player1.Update(gameTime)
+        rectPlayer1 = Player1.Rectangulo
+        texturaPlayer1 = Player1.Colores()
+
+        'Items simples
+        For i As Short = 0 To NumS - 1
+            ItemE(i).rect = New Rectangle(ItemE(i).scroll.x1, ItemE(i).scroll.y1, ItemE(i).Text.Width, ItemE(i).Text.Height)
+            If ItemE(i).Vis = True AndAlso intersectPixel(rectPlayer1, texturaPlayer1, ItemE(i).rect, ItemE(i).texturaC) Then
+                ItemE(i).Vis = False
+                Efecto(5)
+                Select Case ItemE(i).Tipo
+                    Case 1                       'Vida
+                        Salud = Math.Min(Salud + 20, 100)
+                    Case 2                       'Velocidad durante Ti2
+                        Speed.X = 2 * VelScroll
+                        Ti2 = 300
+                    Case 3                       'Estrella
+                        NumES += 1
+                    Case 4                       'Vida completa
+                        Salud = 100
+                End Select
+            End If
+        Next
+
+        'Items volar
+        If CIv = False Then
+            rectItemVolar = New Rectangle(ItemScroll.x1, ItemScroll.y1, ItemVolar.Width, ItemVolar.Height)
+            If intersectPixel(rectPlayer1, texturaPlayer1, rectItemVolar, texturaItemVolar) Then
+                CIv = True
+                Efecto(5)
+            End If
+            For f As Short = 0 To NumF - 1
+                ItemF(f).rect = New Rectangle(ItemF(f).scroll.x1, ItemF(f).scroll.y1, ItemVolar.Width, ItemVolar.Height)
+                If ItemF(f).Vis = True AndAlso intersectPixel(rectPlayer1, texturaPlayer1, ItemF(f).rect, ItemF(f).texturaC) Then
+                    ItemF(f).Vis = False
+                    CIv = True
+                    Efecto(5)
+                End If
+            Next
+        Else
+            Ti1 -= 1
+            If Ti1 = 0 Then
+                CIv = False
+                Ti1 = 6360
+            End If
+        End If
+
+        'Estrella bonus delante de Kirby, parpadeando
+        If NumES <> 0 Then
+            rectEstrella = New Rectangle(rectPlayer1.Right + 4, rectPlayer1.Top + 8, Estrella.Width, Estrella.Height)
+            TiEC -= 1
+            If TiEC = 0 Then
+                TiEC = 180
+            End If
+            EstrellaColor = If(TiEC > 90, Color.White, Color.Yellow)
+        End If
+
+        'Enemigos
+        MalotesEnemigos()
+        For n As Integer = 0 To NumE - 1
+            If Enemigos(n).Vis = True Then
+                Enemigos(n).Update(gameTime)
+                rectEnemigos(n) = Enemigos(n).Rectangulo
+                If NumES <> 0 AndAlso DetectaColision(rectEstrella, rectEnemigos(n)) AndAlso intersectPixel(rectEstrella, texturaEstrella, rectEnemigos(n), Enemigos(n).Colores()) Then
+                    If n = 90 Then                       'BOSS: pierde salud poco a poco
+                        SaludF -= 1
+                        If SaludF Mod 10 = 0 Then
+                            Efecto(3)
+                        End If
+                        If SaludF = 0 Then
+                            Enemigos(n).Vis = False
+                        End If
+                    Else
+                        Enemigos(n).Vis = False
+                        Efecto(3)
+                    End If
+                ElseIf DetectaColision(rectPlayer1, rectEnemigos(n)) AndAlso intersectPixel(rectPlayer1, texturaPlayer1, rectEnemigos(n), Enemigos(n).Colores()) Then
+                    Salud -= 1
+                    If Salud Mod 10 = 0 Then
+                        Efecto(3)
+                    End If
+                    If Estado = 0 AndAlso (Malote(n) Is Content.Load(Of Texture2D)("Imagenes\WaddleDeeR") OrElse Malote(n) Is Content.Load(Of Texture2D)("Imagenes\WaddleDeeL")) Then
+                        Estado = 1
+                    End If
+                End If
+            End If
+        Next
+        rectSalud.Width = Salud * 2
+        rectSaludF.Width = SaludF
+        If Salud <= 0 Then
+            MK = True
+            Efecto(4)
+        End If
+
+        'Estados WaddleDee
+        If Estado = 1 Then
+            KirbyColor = ColoresT(NumeroT - 1)
+            TemT -= 1
+            If TemT = 0 Then
+                Estado = 2
+                TemT = 480
+                KirbyColor = Color.White
+                NumeroT = NumeroT Mod 7 + 1
+            End If
+        ElseIf Estado = 2 Then
+            WaddleDee.PosTextura = New Vector2(rectPlayer1.Right + 4, rectPlayer1.Bottom - 50)
+            WaddleDee.Update(gameTime)
+            TiF -= 1
+            WaddleDeeColor = Color.White * (TiF / 300.0F)
+            If TiF = 0 Then
+                Estado = 0
+                TiF = 300
+                WaddleDeeColor = Color.White
+            End If
+        End If
+
+        'Puerta: al final del escenario, y en el nivel 4 sólo sin el boss
+        rectPuerta = New Rectangle(PuertaScroll.x1, PuertaScroll.y1, Puerta.Width, Puerta.Height)
+        If STOP_f = True AndAlso (NIVEL <> 4 OrElse Enemigos(90).Vis = False) AndAlso DetectaColision(rectPlayer1, rectPuerta) Then
+            CIp = True
+            Efecto(6)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' One step of the stage to the left: background, items, platforms, door and enemies.
+    ''' </summary>
+    Private Sub Desplazar(ByVal gameTime As GameTime)
+        Desplaza.Update(gameTime, 1)
+        ItemScroll.Update(gameTime, 1)
+        PuertaScroll.Update(gameTime, 1)
+        For n As Integer = 0 To NumP - 1
+            Plataforma(n).Update(gameTime, 1)
+        Next
+        For i As Short = 0 To NumS - 1
+            ItemE(i).scroll.Update(gameTime, 1)
+        Next
+        For f As Short = 0 To NumF - 1
+            ItemF(f).scroll.Update(gameTime, 1)
+        Next
+        For n As Integer = 0 To NumE - 1
+            Enemigos(n).PosTextura.X -= VelScroll
+        Next
+        If Desplaza.MoverX(11).X <= 0 Then
+            STOP_f = True
+        End If
+    End Sub
+
+    Private Sub PantallaFinal()
+        Dim raton As MouseState = Mouse.GetState()
+        If btnMenu.Clic(raton) Then
+            GO = True
+            CambiaNivel(1)
+        ElseIf OpcionMenuFinal = MenuFinal.Seleccion AndAlso btnCanal.Clic(raton) Then
+            Process.Start(New ProcessStartInfo(PaginaCanal) With {.UseShellExecute = True})
+            OpcionMenuFinal = MenuFinal.CanalYoutube
+        End If
     End Sub
 
     Protected Overrides Sub UnloadContent()

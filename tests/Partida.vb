@@ -41,12 +41,16 @@ Public Class Partida
         GetType(Keyboard).GetMethod("SetKeys", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, {New List(Of Keys)(teclas)})
     End Sub
 
-    ''' <summary>Holds the left button at (x, y) of the window for one frame.</summary>
+    ''' <summary>
+    ''' Clicks at (x, y) of the window: the pointer goes there and xdotool holds the left button
+    ''' down for one frame.
+    ''' </summary>
     Public Sub Clic(x As Integer, y As Integer)
-        Dim campo As FieldInfo = GetType(GameWindow).GetField("MouseState", Flags)
-        campo.SetValue(Juego.Window, New MouseState(x, y, 0, ButtonState.Pressed, ButtonState.Released, ButtonState.Released, ButtonState.Released, ButtonState.Released))
+        Mouse.SetPosition(x, y)
+        Process.Start("xdotool", "mousedown 1").WaitForExit()
         Juego.RunOneFrame()
-        campo.SetValue(Juego.Window, New MouseState())
+        Process.Start("xdotool", "mouseup 1").WaitForExit()
+        Juego.RunOneFrame()
     End Sub
 
     Public Function Campo(Of T)(nombre As String) As T

@@ -412,24 +412,7 @@ Public Class Game1
         End If
 
         If GOo = False Then
-            If teclado.IsKeyDown(Keys.Down) Then
-                If SWTeclaD = False And MenuP < 3 Then
-                    MenuP += 1
-                    Efecto(0)
-                End If
-                SWTeclaD = True
-            Else
-                SWTeclaD = False
-            End If
-            If teclado.IsKeyDown(Keys.Up) Then
-                If SWTeclaU = False And MenuP > 1 Then
-                    MenuP -= 1
-                    Efecto(0)
-                End If
-                SWTeclaU = True
-            Else
-                SWTeclaU = False
-            End If
+            MueveCursor(teclado, MenuP, 3, SWTeclaD, SWTeclaU)
             If enter Then
                 Efecto(1)
                 Select Case MenuP
@@ -443,24 +426,7 @@ Public Class Game1
                 End Select
             End If
         Else
-            If teclado.IsKeyDown(Keys.Down) Then
-                If SWTeclaD2 = False And MenuO < 5 Then
-                    MenuO += 1
-                    Efecto(0)
-                End If
-                SWTeclaD2 = True
-            Else
-                SWTeclaD2 = False
-            End If
-            If teclado.IsKeyDown(Keys.Up) Then
-                If SWTeclaU2 = False And MenuO > 1 Then
-                    MenuO -= 1
-                    Efecto(0)
-                End If
-                SWTeclaU2 = True
-            Else
-                SWTeclaU2 = False
-            End If
+            MueveCursor(teclado, MenuO, 5, SWTeclaD2, SWTeclaU2)
             If enter Then
                 Select Case MenuO
                     Case 1
@@ -494,6 +460,31 @@ Public Class Game1
 
         If teclado.IsKeyDown(Keys.Escape) Then
             Me.Exit()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Moves a menu's cursor one step for each press of Down or Up, from 1 to Max; the two switches
+    ''' keep a held key from repeating.
+    ''' </summary>
+    Private Sub MueveCursor(ByVal teclado As KeyboardState, ByRef Cursor As Integer, ByVal Max As Integer, ByRef SWD As Boolean, ByRef SWU As Boolean)
+        If teclado.IsKeyDown(Keys.Down) Then
+            If SWD = False And Cursor < Max Then
+                Cursor += 1
+                Efecto(0)
+            End If
+            SWD = True
+        Else
+            SWD = False
+        End If
+        If teclado.IsKeyDown(Keys.Up) Then
+            If SWU = False And Cursor > 1 Then
+                Cursor -= 1
+                Efecto(0)
+            End If
+            SWU = True
+        Else
+            SWU = False
         End If
     End Sub
 

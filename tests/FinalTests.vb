@@ -12,8 +12,7 @@ Public Class FinalTests
 
     <Fact>
     Sub LaPuertaLlevaAlSiguienteNivelConSaludYEstrellas()
-        Using p As New Partida()
-            p.Pulsa(Keys.Enter)
+        Using p As Partida = Partida.Jugando()
             p.Pon("Salud", 60)
             p.Pon("NumES", 2)
             ALaPuerta(p, False)
@@ -32,8 +31,7 @@ Public Class FinalTests
 
     <Fact>
     Sub EnElNivel4LaPuertaEsperaAQueLaEstrellaVenzaAlBoss()
-        Using p As New Partida()
-            p.Pulsa(Keys.Enter)
+        Using p As Partida = Partida.Jugando()
             p.Llama("CambiaNivel", 4)
             p.Pon("Salud", 100000)
             ALaPuerta(p, True)

@@ -3,12 +3,6 @@ Imports Microsoft.Xna.Framework.Input
 Imports Xunit
 
 Public Class ItemTests
-    Private Shared Function Jugar() As Partida
-        Dim p As New Partida()
-        p.Pulsa(Keys.Enter)
-        Return p
-    End Function
-
     ''' <summary>Kirby onto item i of ItemE.</summary>
     Private Shared Sub Coge(p As Partida, i As Integer)
         Dim r As MKirby.Scroll = p.Item(Of MKirby.Scroll)("ItemE", i, "scroll")
@@ -18,7 +12,7 @@ Public Class ItemTests
 
     <Fact>
     Sub CadaItemSeOcultaYDaSuEfecto()
-        Using p As Partida = Jugar()
+        Using p As Partida = Partida.Jugando()
             For n As Integer = 0 To 35
                 p.Enemigo(n).Vis = False
             Next
@@ -41,7 +35,7 @@ Public Class ItemTests
 
     <Fact>
     Sub LaEstrellaVenceAlEnemigoQueToca()
-        Using p As Partida = Jugar()
+        Using p As Partida = Partida.Jugando()
             Dim mascara As MKirby.Animacion = p.Enemigo(5)
             p.Kirby(mascara.PosTextura.X - 50, 530)
             Assert.True(mascara.Vis)
@@ -54,7 +48,7 @@ Public Class ItemTests
 
     <Fact>
     Sub ElItemVolarDejaVolarMientrasDura()
-        Using p As Partida = Jugar()
+        Using p As Partida = Partida.Jugando()
             Dim volar As MKirby.Scroll = p.Campo(Of MKirby.Scroll)("ItemScroll")
             p.Kirby(volar.x1, volar.y1)
             Assert.True(p.Campo(Of Boolean)("CIv"))
@@ -74,7 +68,7 @@ Public Class ItemTests
 
     <Fact>
     Sub TocarUnWaddleDeePasaPorLosEstados1Y2()
-        Using p As Partida = Jugar()
+        Using p As Partida = Partida.Jugando()
             p.Llama("CambiaNivel", 2)
             Dim waddle As MKirby.Animacion = p.Enemigo(0)
             p.Kirby(waddle.PosTextura.X, 530)

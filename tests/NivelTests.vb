@@ -4,15 +4,9 @@ Imports Microsoft.Xna.Framework.Input
 Imports Xunit
 
 Public Class NivelTests
-    Private Shared Function Jugar() As Partida
-        Dim p As New Partida()
-        p.Pulsa(Keys.Enter)
-        Return p
-    End Function
-
     <Fact>
     Sub LaDerechaDesplazaElEscenarioConTodoHastaSuFinal()
-        Using p As Partida = Jugar()
+        Using p As Partida = Partida.Jugando()
             For n As Integer = 0 To 20          'Sin las Mascara del suelo
                 p.Enemigo(n).Vis = False
             Next
@@ -41,7 +35,7 @@ Public Class NivelTests
 
     <Fact>
     Sub ArribaSaltaYCaeAlSueloOSobreUnaPlataforma()
-        Using p As Partida = Jugar()
+        Using p As Partida = Partida.Jugando()
             p.Frames(1, Keys.Up)
             Assert.True(p.Campo(Of Boolean)("Salto"))
             Assert.True(p.Campo(Of Vector2)("Pos1").Y < 530)
@@ -61,7 +55,7 @@ Public Class NivelTests
 
     <Fact>
     Sub UnEnemigoQuitaSaludHastaGameOverYF1VuelveAlTitulo()
-        Using p As Partida = Jugar()
+        Using p As Partida = Partida.Jugando()
             Dim mascara As MKirby.Animacion = p.Enemigo(0)
             Assert.Equal(510.0F, mascara.PosTextura.Y)
             p.Kirby(mascara.PosTextura.X, 530)
@@ -88,7 +82,7 @@ Public Class NivelTests
 
     <Fact>
     Sub CadaNivelTieneSusEnemigosYElCuartoSuBoss()
-        Using p As Partida = Jugar()
+        Using p As Partida = Partida.Jugando()
             Dim malote As Texture2D() = p.Campo(Of Texture2D())("Malote")
             For Each nivel As Integer() In {New Integer() {2, 42, 0, 30}, New Integer() {3, 43, 17, 34}, New Integer() {4, 91, 55, 29}}
                 p.Llama("CambiaNivel", nivel(0))

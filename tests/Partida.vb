@@ -20,6 +20,13 @@ Public Class Partida
         Juego.RunOneFrame()
     End Sub
 
+    ''' <summary>A game started from the title with Enter on Jugar.</summary>
+    Public Shared Function Jugando() As Partida
+        Dim p As New Partida()
+        p.Pulsa(Keys.Enter)
+        Return p
+    End Function
+
     ''' <summary>Runs n frames with the keys held, then lets them go.</summary>
     Public Sub Frames(n As Integer, ParamArray teclas() As Keys)
         Teclado(teclas)

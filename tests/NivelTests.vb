@@ -14,13 +14,15 @@ Public Class NivelTests
             Dim plataforma As MKirby.Scroll = p.Campo(Of MKirby.Scroll())("Plataforma")(0)
             Dim enemigoX As Single = p.Enemigo(35).PosTextura.X
             Dim puertaX As Integer = p.Campo(Of MKirby.Scroll)("PuertaScroll").x1
+            Dim reloj As Stopwatch = Stopwatch.StartNew()
             p.Frames(175, Keys.Right)
+            Dim vuelo As Single = 10 * CSng(reloj.ElapsedMilliseconds / 140 + 1)    'Lo que el Bronto pudo volar solo
             Assert.Equal(400.0F, p.Campo(Of Vector2)("Pos1").X)
             Dim paso As Single = -fondo.MoverX(0).X
             Assert.True(paso > 0)
             Assert.Equal(300 - paso, plataforma.x1)
             Assert.Equal(puertaX - paso, p.Campo(Of MKirby.Scroll)("PuertaScroll").x1)
-            Assert.InRange(p.Enemigo(35).PosTextura.X, enemigoX - paso - 100, enemigoX - paso + 100)
+            Assert.InRange(p.Enemigo(35).PosTextura.X, enemigoX - paso - vuelo, enemigoX - paso + vuelo)
             Assert.False(p.Campo(Of Boolean)("STOP_f"))
 
             For i As Integer = 1 To 2300

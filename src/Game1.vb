@@ -255,7 +255,10 @@ Public Class Game1
     End Sub
 
     Protected Overrides Sub LoadContent()
-        spriteBatch = New SpriteBatch(GraphicsDevice)
+        ' LoadContent runs again with each Initialize; one SpriteBatch serves every level.
+        If spriteBatch Is Nothing Then
+            spriteBatch = New SpriteBatch(GraphicsDevice)
+        End If
         Fuente1 = Content.Load(Of SpriteFont)("Fuente1")
         Fuente2 = Content.Load(Of SpriteFont)("Fuente2")
         FondoP = Content.Load(Of Texture2D)("Imagenes\FondoP")

@@ -142,7 +142,7 @@ Public Class Game1
     ''' <summary>
     ''' Bound 11 gives 12 slots, 0 to 11.
     ''' </summary>
-    Dim Sonido() As SoundEffect = New SoundEffect(11) {}       'Array de efectos de sonido (se puede añadir más sonidos fácilmente - Max 12)
+    Dim Sonido(11) As SoundEffect       'Array de efectos de sonido (se puede añadir más sonidos fácilmente - Max 12)
 
     Const Suelo As Integer = 570              'Línea del suelo: pies de Kirby y de los enemigos caminantes
     Const VelScroll As Integer = 4            'Pasos del scroll (y velocidad normal de Kirby)
@@ -840,7 +840,7 @@ Public Class Game1
                 spriteBatch.Draw(LogoIv, New Vector2(740, 5), Color.White)      'TEXTURA LOGO ITEM VOLAR
                 ' Ti1 counts 60ths of a second; integer division shows whole seconds, e.g. the
                 ' starting 6360 shows 106.
-                spriteBatch.DrawString(Fuente2, CInt(Ti1 \ 60).ToString, New Vector2(770, 5), Color.Yellow)      'Tiempo Item 1
+                spriteBatch.DrawString(Fuente2, (Ti1 \ 60).ToString, New Vector2(770, 5), Color.Yellow)      'Tiempo Item 1
             End If
             PuertaScroll.Draw2(spriteBatch)
 
@@ -1183,10 +1183,9 @@ Public Class Game1
 
 
     Private Sub Enemigos_Mascara(ByVal NU As Integer, ByVal Cambio As Integer)    'Enemigo mascara rojo lateral
-        Dim random As Single = 0
         ' Rnd is in [0, 1), so Int gives a whole number from 0 to 900, 901 values; that is why the
         ' exact = comparisons below can match.
-        random = Int((901 * Rnd()) + 0)       'Numero aleatorio de 0 a 900
+        Dim random As Single = Int(901 * Rnd())       'Numero aleatorio de 0 a 900
 
         ' On a call at ground Y 510, a 1 in 901 draw stops the enemy.
         If random = 450 And Enemigos(NU).PosTextura.Y = 510 Then
@@ -1298,7 +1297,7 @@ Public Class Game1
             Enemigos(NU).Load(Malote(NU), Enemigos(NU).PosTextura, 114, 120, 6, 140, False, 1.0, True, False, Si, 0, Cambio)
         ElseIf Enemigos(NU).Speed.X < 0 Then
             Malote(NU) = Content.Load(Of Texture2D)("Imagenes\BossL")
-            Enemigos(NU).Load(Malote(NU), Enemigos(NU).PosTextura, 114, 120, 6, 140, True, 1.0, True, False, 0 - Si, 0, Cambio)
+            Enemigos(NU).Load(Malote(NU), Enemigos(NU).PosTextura, 114, 120, 6, 140, True, 1.0, True, False, -Si, 0, Cambio)
         End If
     End Sub
 

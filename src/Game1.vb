@@ -1281,23 +1281,23 @@ Public Class Game1
     End Sub
 
     Private Sub EnemigoFinal(ByVal NU As Integer, ByVal Cambio As Integer)          'Enemigo Final BOSS
-        Dim Si As Integer
+        Dim Velocidad As Integer
         ' SaludF starts at 200, so the boss moves at 15 until its health drops below 100, then at
         ' 25. Example: SaludF 99 gives 25.
         If SaludF >= 100 Then           'Velocidad mínima > (máxima)
-            Si = 15
+            Velocidad = 15
         Else
-            Si = 25
+            Velocidad = 25
         End If
 
         ' The sign of Speed.X picks the texture, and the value passed keeps that sign: 15 or -15
         ' at full health.
         If Enemigos(NU).Speed.X > 0 Then
             Malote(NU) = Content.Load(Of Texture2D)("Imagenes\BossD")
-            Enemigos(NU).Load(Malote(NU), Enemigos(NU).PosTextura, 114, 120, 6, 140, False, 1.0, True, False, Si, 0, Cambio)
+            Enemigos(NU).Load(Malote(NU), Enemigos(NU).PosTextura, 114, 120, 6, 140, False, 1.0, True, False, Velocidad, 0, Cambio)
         ElseIf Enemigos(NU).Speed.X < 0 Then
             Malote(NU) = Content.Load(Of Texture2D)("Imagenes\BossL")
-            Enemigos(NU).Load(Malote(NU), Enemigos(NU).PosTextura, 114, 120, 6, 140, True, 1.0, True, False, -Si, 0, Cambio)
+            Enemigos(NU).Load(Malote(NU), Enemigos(NU).PosTextura, 114, 120, 6, 140, True, 1.0, True, False, -Velocidad, 0, Cambio)
         End If
     End Sub
 

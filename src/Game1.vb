@@ -90,7 +90,7 @@ Public Class Game1
     ''' through ItemE(i) or ItemF(f) directly.
     ''' </summary>
     Private Structure ItemVarios
-        Dim Text As Texture2D         'Textura items puntos
+        Dim Textura As Texture2D       'Textura items puntos
         Dim Tipo As Short              'Tipo (1 - 4)
         Dim rect As Rectangle        'Rectangulos items puntos
         Dim texturaC() As Color         'Textura Colores
@@ -314,16 +314,16 @@ Public Class Game1
 
         For i As Short = 0 To NumS - 1
             ItemE(i).Tipo = CShort(i Mod 4 + 1)
-            ItemE(i).Text = Content.Load(Of Texture2D)("Imagenes\Item" + CStr(ItemE(i).Tipo))
-            ItemE(i).texturaC = Colores(ItemE(i).Text)
-            ItemE(i).scroll.Load(ItemE(i).Text, ItemE(i).Text, VelScroll)
+            ItemE(i).Textura = Content.Load(Of Texture2D)("Imagenes\Item" + CStr(ItemE(i).Tipo))
+            ItemE(i).texturaC = Colores(ItemE(i).Textura)
+            ItemE(i).scroll.Load(ItemE(i).Textura, ItemE(i).Textura, VelScroll)
             ItemE(i).scroll.x1 = 500 + i * 1000
             ItemE(i).scroll.y1 = Suelo - 30 - (i Mod 3) * 50
         Next
 
         ItemScroll.Load(ItemVolar, ItemVolar, VelScroll)
         For f As Short = 0 To NumF - 1
-            ItemF(f).Text = ItemVolar
+            ItemF(f).Textura = ItemVolar
             ItemF(f).texturaC = texturaItemVolar
             ItemF(f).scroll.Load(ItemVolar, ItemVolar, VelScroll)
         Next
@@ -557,7 +557,7 @@ Public Class Game1
 
         'Items simples
         For i As Short = 0 To NumS - 1
-            ItemE(i).rect = New Rectangle(ItemE(i).scroll.x1, ItemE(i).scroll.y1, ItemE(i).Text.Width, ItemE(i).Text.Height)
+            ItemE(i).rect = New Rectangle(ItemE(i).scroll.x1, ItemE(i).scroll.y1, ItemE(i).Textura.Width, ItemE(i).Textura.Height)
             If ItemE(i).Vis = True AndAlso intersectPixel(rectPlayer1, texturaPlayer1, ItemE(i).rect, ItemE(i).texturaC) Then
                 ItemE(i).Vis = False
                 Efecto(5)
